@@ -8,6 +8,7 @@ Module Unit
 
     'Makes a new working folder, with the unit's files laid out in it or empty
     Function NewUnit(ByVal bLaidOut As Boolean) As String
+        EndStandIns()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
         Environment.CurrentDirectory = folder
@@ -43,6 +44,27 @@ Module Unit
             Application.DoEvents()
             Threading.Thread.Sleep(20)
         End While
+    End Sub
+
+    'Records every text that the status line shows
+    Function StatusTexts(ByVal form As Global.QuickStart.QuickStart) As List(Of String)
+        Dim texts As New List(Of String)
+        AddHandler form.lblStatus.TextChanged, Sub() texts.Add(form.lblStatus.Text)
+        Return texts
+    End Function
+
+    'Answers the next message box with result
+    Sub Answer(ByVal result As DialogResult)
+        Dim answerer As New Timer With {.Interval = 200, .Enabled = True}
+        AddHandler answerer.Tick, Sub()
+                                      For Each box As Form In Application.OpenForms
+                                          If Not TypeOf box Is Global.QuickStart.QuickStart Then
+                                              answerer.Dispose()
+                                              box.DialogResult = result
+                                              Exit For
+                                          End If
+                                      Next
+                                  End Sub
     End Sub
 
     Function Running(ByVal name As String) As Boolean
