@@ -7,10 +7,11 @@
 
 int main(int argc, char **argv)
 {
-    const char *name = strrchr(argv[0], '/');
-    printf("stand-in for %s: running\n", name ? name + 1 : argv[0]);
+    const char *slash = strrchr(argv[0], '/');
+    const char *name = slash ? slash + 1 : argv[0];
+    printf("stand-in for %s: running\n", name);
     fflush(stdout);
     sleep(4);
-    printf("stand-in for %s: ended\n", name ? name + 1 : argv[0]);
+    printf("stand-in for %s: ended\n", name);
     return 0;
 }

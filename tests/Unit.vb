@@ -7,14 +7,13 @@ Module Unit
     Private ReadOnly Stubs As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "stubs"))
 
     'Makes a new working folder, with the unit's files laid out in it or empty
-    Function NewUnit(ByVal bLaidOut As Boolean) As String
+    Sub NewUnit(ByVal bLaidOut As Boolean)
         EndStandIns()
         Dim folder As String = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
         Environment.CurrentDirectory = folder
         If bLaidOut Then Relink()
-        Return folder
-    End Function
+    End Sub
 
     'Runs stubs/layout again after a test changed the unit's files
     Sub Relink()
