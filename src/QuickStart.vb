@@ -113,7 +113,7 @@ Public Class QuickStart
         'Show Recover Status
         If (bDoShowStatusRecover) Then
             Dim strFix As String
-            strFix = processRecover.StandardOutput.ReadToEnd
+            strFix = strRecoverOutput
             If strFix.Length > 20 Then
                 lblStatus.Text = strFix.Substring(strFix.Length - 20)
             Else
@@ -172,11 +172,13 @@ Public Class QuickStart
         If Not (bCheckD.Exists) Then
             lblStatus.Text = "D: Mode Launch"
             LaunchApp(False)
+            Return
         End If
 
         If DetectDebug.Exists() Then
             lblStatus.Text = "D: Mode Launch"
             LaunchApp(False)
+            Return
         End If
 
         LaunchApp(True)
@@ -229,10 +231,13 @@ Public Class QuickStart
     End Sub
 
     Public processRecover As System.Diagnostics.Process
+    Dim strRecoverOutput As String = ""
     Public processEnHORM As System.Diagnostics.Process
     Private Sub btnRecover_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRecover.Click
 
         Dim RecoverFile As System.IO.FileInfo
+        RecoverE.Refresh()
+        RecoverF.Refresh()
 
         If RecoverE.Exists Then
             RecoverFile = RecoverE
@@ -258,6 +263,10 @@ Public Class QuickStart
                         .CreateNoWindow = True
                     End With
                     processRecover = Process.Start(recoverCMD)
+                    strRecoverOutput = ""
+                    AddHandler processRecover.OutputDataReceived, Sub(s, ev) strRecoverOutput &= ev.Data & vbCrLf
+                    processRecover.BeginOutputReadLine()
+                    processRecover.StandardInput.Close()
                 End If
             Catch ex As Win32Exception
                 bDoShowStatusRecover = False
@@ -296,6 +305,8 @@ Public Class QuickStart
 
     Private Sub btnRunUpdater_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRunUpdater.Click
 
+        FindUpdatesE.Refresh()
+        FindUpdatesF.Refresh()
         If FindUpdatesE.Exists Then
             lblStatus.Text = "Launch Updater"
             Process.Start(FindUpdatesE.FullName)

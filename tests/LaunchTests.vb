@@ -2,15 +2,23 @@
 Public Class LaunchTests
 
     <Fact>
-    Public Sub StartFlowmeter_InDMode_StartsDThenCApp()
+    Public Sub StartFlowmeter_InDModeOrDebugMode_StartsTheDAppOnce()
         NewUnit(True)
-        Using form = ShowForm()
-            Dim texts As List(Of String) = StatusTexts(form)
-            form.btnStartFlowMeter.PerformClick()
-            Assert.Equal({"D: Mode Launch", "Launch D Mode", "Normal Start APP"}, texts)
-            Pump(0.5)
-            Assert.True(Running("PortablePCApp"))
-        End Using
+        For Each bDebug As Boolean In {False, True}
+            If bDebug Then
+                EndStandIns()
+                System.IO.File.WriteAllText("D:/Program Files/PortableFlowmeter/state/EMBMode.inf", "")
+                System.IO.File.WriteAllText("D:/Program Files/PortableFlowmeter/state/DebugMode.inf", "")
+                Relink()
+            End If
+            Using form = ShowForm()
+                Dim texts As List(Of String) = StatusTexts(form)
+                form.btnStartFlowMeter.PerformClick()
+                Assert.Equal({"D: Mode Launch", "Launch D Mode"}, texts)
+                Pump(0.5)
+                Assert.Equal(1, Process.GetProcessesByName("PortablePCApp").Length)
+            End Using
+        Next
     End Sub
 
     <Fact>
@@ -49,26 +57,28 @@ Public Class LaunchTests
     End Sub
 
     <Fact>
-    Public Sub Updater_StartsFromE_ElseFromF()
+    Public Sub Updater_StartsFromE_ElseFromF_AfterTheDriveChanged()
         NewUnit(True)
-        For Each drive As String In {"E:", "F:"}
-            If drive = "F:" Then
-                EndStandIns()
-                Directory.CreateDirectory("F:")
-                Directory.Move("E:/PortableFlowmeter", "F:/PortableFlowmeter")
-                Relink()
-            End If
-            Using form = ShowForm()
+        Using form = ShowForm()
+            For Each drive As String In {"E:", "F:"}
+                If drive = "F:" Then
+                    EndStandIns()
+                    Directory.CreateDirectory("F:")
+                    Directory.Move("E:/PortableFlowmeter", "F:/PortableFlowmeter")
+                    Relink()
+                    Pump(1.2)
+                End If
+                form.lblStatus.Text = ""
                 form.btnRunUpdater.PerformClick()
                 Assert.Equal("Launch Updater", form.lblStatus.Text)
                 Pump(0.5)
                 Assert.True(Running("Flashinator"), drive)
-            End Using
-        Next
+            Next
+        End Using
     End Sub
 
     <Fact>
-    Public Sub Recovery_RunsAfterYes_ShowingItsOutput_AndNotAfterNo()
+    Public Sub Recovery_RunsAfterYes_ShowingItsProgress_AndNotAfterNo()
         NewUnit(True)
         Using form = ShowForm()
             Pump(1.2)
@@ -78,16 +88,26 @@ Public Class LaunchTests
             Assert.Null(form.processRecover)
             Assert.Empty(texts)
 
-            Answer(DialogResult.Yes)
-            form.btnRecover.PerformClick()
-            Assert.NotNull(form.processRecover)
-            Dim stopAt As DateTime = DateTime.Now.AddSeconds(10)
-            While form.lblStatus.Text <> "Recovery Finished" And DateTime.Now < stopAt
-                Pump(0.2)
-            End While
-            Assert.Equal("Recovery Finished", form.lblStatus.Text)
-            Assert.Contains(texts, Function(text) text.Contains("Recovery complete"))
-            Assert.Null(form.processRecover)
+            For Each drive As String In {"E:", "F:"}
+                If drive = "F:" Then
+                    'The script is now on F: and ends by reading an answer
+                    Directory.CreateDirectory("F:/Program Files")
+                    Directory.Move("E:/Program Files/PortableFlowmeter", "F:/Program Files/PortableFlowmeter")
+                    System.IO.File.AppendAllText("F:/Program Files/PortableFlowmeter/recovery/recovery.bat", "read answer" & vbLf)
+                    Relink()
+                End If
+                Answer(DialogResult.Yes)
+                form.btnRecover.PerformClick()
+                Assert.NotNull(form.processRecover)
+                Pump(1.5)
+                Assert.Contains("step", form.lblStatus.Text)
+                Dim stopAt As DateTime = DateTime.Now.AddSeconds(10)
+                While form.lblStatus.Text <> "Recovery Finished" And DateTime.Now < stopAt
+                    Pump(0.2)
+                End While
+                Assert.Equal("Recovery Finished", form.lblStatus.Text)
+                Assert.Null(form.processRecover)
+            Next
         End Using
     End Sub
 
