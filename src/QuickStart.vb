@@ -366,7 +366,7 @@ Public Class VersionFromFile
         Dim index As Integer = ScannedLines(2).LastIndexOf("=")
         Dim s As String = Mid(ScannedLines(2), index + 2)
 
-        If (-1 = index) And bJibbish Then
+        If (-1 = index) Or bJibbish Then
             Success = False
             Return
         Else
