@@ -168,8 +168,8 @@ Public Class QuickStart
         Dim DetectDebug As System.IO.FileInfo
         DetectDebug = New System.IO.FileInfo("D:\Program Files\PortableFlowmeter\state\DebugMode.inf")
 
-        Dim bCheckD As New System.IO.FileInfo("D:\Program Files\PortableFlowmeter\state\EMBMode.inf")
-        If Not (bCheckD.Exists) Then
+        Dim DetectEMBMode As New System.IO.FileInfo("D:\Program Files\PortableFlowmeter\state\EMBMode.inf")
+        If Not (DetectEMBMode.Exists) Then
             lblStatus.Text = "D: Mode Launch"
             LaunchApp(False)
             Return
